@@ -87,7 +87,7 @@ Public Class Form1
             If result = DialogResult.Yes Then
                 ' The path is built from the Tag before the node is touched.
                 Dim info As New System.IO.FileInfo(FilePath & DataMap & selectedNode.Tag & ".rtf")
-                selectedNode.Nodes.Remove(selectedNode)
+                selectedNode.Remove()
                 info.Delete()
             End If
         Else
