@@ -88,6 +88,9 @@ Module Module1
             'Assign the new font to the selected text.  
             rtbMW.SelectionFont = New Font(currentFont.FontFamily, _
                 currentFont.Size, newStyleN)
+            ' Mono's RichTextBox reports the old font of a selection made by mouse or keyboard
+            ' until the selection is set again.
+            rtbMW.Select(rtbMW.SelectionStart, rtbMW.SelectionLength)
             'Set focus back to the rich text box.  
             rtbMW.Focus()
         End If

@@ -135,12 +135,22 @@ Public Class FormTests
         f.Close()
     End Sub
 
+    ' Selects the text from one character to another as a mouse drag over the box does.
+    Private Shared Sub MouseSelect(ByVal box As RichTextBox, ByVal first As Integer, ByVal last As Integer)
+        For Each m In {&H201, &H200, &H202}
+            Dim p = box.GetPositionFromCharIndex(If(m = &H201, first, last)) + New Size(1, 3)
+            Dim msg = Message.Create(box.Handle, m, New IntPtr(If(m = &H202, 0, 1)), New IntPtr(p.Y << 16 Or p.X))
+            GetType(RichTextBox).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(box, {msg})
+        Next
+    End Sub
+
     <Fact>
     Public Sub StyleButtonsToggleOneStyleKeepingTheOthersAndFollowTheSelection()
         Dim f = Start()
         Dim box = f.RichTextBox1
         box.Text = "vet schuin"
-        box.Select(0, 3)
+        MouseSelect(box, 0, 3)
+        Assert.Equal(3, box.SelectionLength)
         Click(f, f.tbbItalic)
         Click(f, f.tbbBold)
         Assert.Equal(FontStyle.Bold Or FontStyle.Italic, box.SelectionFont.Style)
