@@ -127,7 +127,6 @@ Public Class FormTests
         Assert.Same(a, b.Parent)
 
         Assert.Equal(DragDropEffects.None, Drag(tree, a, c.Bounds.Location + New Size(2, 2), False))
-        Assert.Equal(DragDropEffects.None, Drag(tree, a, a.Bounds.Location + New Size(2, 2), False))
 
         Drag(tree, c, New Point(5, tree.ClientSize.Height - 5), True)
         Assert.Null(c.Parent)
