@@ -66,6 +66,8 @@ Public Class Form1
     End Function
     ' ContextMenu<-------------------------------------------------------------------
     Private Sub ctxMenu1_AddLine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxMenu1_AddLine.Click
+        ' With no line selected, as after the last one is deleted, there is nothing to add to.
+        If TreeView1.SelectedNode Is Nothing Then Exit Sub
         ' Sorting is off while adding, so the new node stays last and LastNode refers to it. With
         ' sorting on, it could be placed elsewhere.
         TreeView1.Sorted = False
@@ -80,6 +82,7 @@ Public Class Form1
     End Sub
     Private Sub ctxMenu1_DeleteLine_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ctxMenu1_DeleteLine.Click
         Dim selectedNode As TreeNode = TreeView1.SelectedNode
+        If selectedNode Is Nothing Then Exit Sub
         ' Only leaf nodes may be deleted, so no child's file is left without a node.
         If selectedNode.GetNodeCount(False) = 0 Then
             Dim result As DialogResult
@@ -160,10 +163,12 @@ Public Class Form1
         Dim treeView As TreeView = CType(sender, TreeView)
         Dim targetPoint As Point = CType(sender, TreeView).PointToClient(New Point(e.X, e.Y))   'x,y coor --> punt
         Dim targetNode As TreeNode = treeView.GetNodeAt(targetPoint) 'Het punt --> Knoop
-        ' DragOver fires repeatedly, so work is only done when the hovered node changes.
-        If treeView.SelectedNode Is targetNode Then Exit Sub      ' Is knoop gelijk? Sluit methode
-        ' The hovered node is selected because DragDrop takes its target from SelectedNode.
-        treeView.SelectedNode = targetNode    ' Zet de target node alszijnde betiteld
+        ' DragOver fires repeatedly, so the selection only changes when the hovered node changes.
+        ' The check below still runs: a drag that starts on the selected node is over it at once.
+        If Not treeView.SelectedNode Is targetNode Then      ' Is knoop gelijk? Sla over
+            ' The hovered node is selected because DragDrop takes its target from SelectedNode.
+            treeView.SelectedNode = targetNode    ' Zet de target node alszijnde betiteld
+        End If
 
         Dim draggedNode As TreeNode = CType(e.Data.GetData("System.Windows.Forms.TreeNode"), TreeNode) ' Pak hier de TreeNode aangeleverd op
         ' Walks up from the target. Dropping a node on itself or one of its descendants would cut

@@ -103,13 +103,14 @@ Public Class FormTests
         f.Close()
     End Sub
 
-    ' Hovers dragged over the point where in the tree, drops it there if drop, and returns the
-    ' effect that the hover allowed.
+    ' Enters the tree with dragged, hovers it over the point where, drops it there if drop and the
+    ' hover allowed it, and returns the effect that the hover allowed.
     Private Shared Function Drag(ByVal tree As TreeView, ByVal dragged As TreeNode, ByVal where As Point, ByVal drop As Boolean) As DragDropEffects
         Dim p = tree.PointToScreen(where)
         Dim args As New DragEventArgs(New DataObject(dragged), 0, p.X, p.Y, DragDropEffects.Move, DragDropEffects.None)
+        Raise(tree, "OnDragEnter", args)
         Raise(tree, "OnDragOver", args)
-        If drop Then Raise(tree, "OnDragDrop", args)
+        If drop AndAlso args.Effect <> DragDropEffects.None Then Raise(tree, "OnDragDrop", args)
         Return args.Effect
     End Function
 
@@ -126,6 +127,7 @@ Public Class FormTests
         Assert.Equal(DragDropEffects.Move, Drag(tree, b, a.Bounds.Location + New Size(2, 2), True))
         Assert.Same(a, b.Parent)
 
+        Assert.Equal(DragDropEffects.None, Drag(tree, b, b.Bounds.Location + New Size(2, 2), False))
         Assert.Equal(DragDropEffects.None, Drag(tree, a, c.Bounds.Location + New Size(2, 2), False))
 
         Drag(tree, c, New Point(5, tree.ClientSize.Height - 5), True)
@@ -236,6 +238,12 @@ Public Class FormTests
         Assert.Single(Answering(DialogResult.Yes, AddressOf f.ctxMenu1_DeleteLine.PerformClick))
         Assert.Empty(index.Nodes)
         Assert.False(File.Exists(NoteFile(line)))
+
+        ' With no line selected, adding or deleting does nothing.
+        f.TreeView1.SelectedNode = Nothing
+        f.ctxMenu1_AddLine.PerformClick()
+        f.ctxMenu1_DeleteLine.PerformClick()
+        Assert.Empty(index.Nodes)
         f.Close()
     End Sub
 
