@@ -84,6 +84,11 @@ Module Module1
                         newStyleN += FontStyle.Underline
                     End If
                 End If
+
+                ' Strikeout has no button of its own and is always carried over.
+                If .Strikeout Then
+                    newStyleN += FontStyle.Strikeout
+                End If
             End With
             'Assign the new font to the selected text.  
             rtbMW.SelectionFont = New Font(currentFont.FontFamily, _
