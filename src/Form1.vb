@@ -40,12 +40,13 @@ Public Class Form1
         fs = Nothing
     End Sub
     Public Shared Function LoadTreeViewData(ByVal treeView As TreeView, ByVal path As String) As Boolean
+        Dim fs As System.IO.FileStream = Nothing
         Try
             ' Create an instance of the serializer
             Dim serializer As New System.Xml.Serialization.XmlSerializer(GetType(TreeViewData))
 
             ' Load the treeView from the location passed in
-            Dim fs As New System.IO.FileStream(path, System.IO.FileMode.Open)
+            fs = New System.IO.FileStream(path, System.IO.FileMode.Open)
             Dim reader As System.Xml.XmlTextReader = _
             New System.Xml.XmlTextReader(fs)
             ' The reader will not fetch external resources referenced by the XML.
@@ -59,6 +60,8 @@ Public Class Form1
             fs = Nothing
             Return True
         Catch e As Exception
+            ' The file is released, so that closing the form can write it again.
+            If Not fs Is Nothing Then fs.Close()
             ' Present error message to the user
             MessageBox.Show(e.Message)
             Return False
