@@ -215,12 +215,11 @@ Public Class Form1
             Case "italic" : ToggleStyle(RichTextBox1, FontStyle.Italic)
             Case "onderstrepen" : ToggleStyle(RichTextBox1, FontStyle.Underline)
             Case "lettertype"
-                FontDialog1.ShowDialog()
-                RichTextBox1.SelectionFont = FontDialog1.Font
+                ' Cancel leaves the selection as it was.
+                If FontDialog1.ShowDialog() = DialogResult.OK Then RichTextBox1.SelectionFont = FontDialog1.Font
                 RichTextBox1.Focus()
             Case "letterkleur"
-                ColorDialog1.ShowDialog()
-                RichTextBox1.SelectionColor = ColorDialog1.Color
+                If ColorDialog1.ShowDialog() = DialogResult.OK Then RichTextBox1.SelectionColor = ColorDialog1.Color
                 RichTextBox1.Focus()
             Case "info www.softwarehouse.example"
                 System.Diagnostics.Process.Start("IExplore.exe", "www.softwarehouse.example")
