@@ -134,16 +134,18 @@ Public Class Form1
         End Try
     End Sub
     Private Sub TreeView1_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
-        ' Clearing first means a node with no file, or an unreadable one, shows an empty note.
+        ' Clearing first means a node with no file shows an empty note. A file that cannot be loaded
+        ' disables the box, so the empty note is not saved over it when the box loses focus.
         DirectCast(RichTextBox1, TextBoxBase).Clear()
         RichTextBox1.Enabled = True
-        If CStr(TreeView1.SelectedNode.Tag) <> "" Then
+        If CStr(TreeView1.SelectedNode.Tag) <> "" AndAlso IO.File.Exists(FilePath & DataMap & TreeView1.SelectedNode.Tag & ".rtf") Then
             Try
                 Dim select_node As TreeNode = TreeView1.SelectedNode
                 Dim File As String = select_node.Tag & ".rtf"
                 RichTextBox1.LoadFile(FilePath & DataMap & File)
             Catch e_error As Exception
-                ' No error!
+                RichTextBox1.Enabled = False
+                MessageBox.Show(e_error.Message)
             End Try
         End If
 
