@@ -1,4 +1,4 @@
-Imports Tree_View
+Imports Library.Tree_View
 
 Public Class Form1
 
