@@ -136,7 +136,7 @@ Public Class Form1
     Private Sub TreeView1_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles TreeView1.AfterSelect
         ' Clearing first means a node with no file shows an empty note. A file that cannot be loaded
         ' disables the box, so the empty note is not saved over it when the box loses focus.
-        DirectCast(RichTextBox1, TextBoxBase).Clear()
+        RichTextBox1.Clear()
         RichTextBox1.Enabled = True
         If CStr(TreeView1.SelectedNode.Tag) <> "" AndAlso IO.File.Exists(FilePath & DataMap & TreeView1.SelectedNode.Tag & ".rtf") Then
             Try
@@ -166,7 +166,7 @@ Public Class Form1
             Exit Sub
         End If
         Dim treeView As TreeView = CType(sender, TreeView)
-        Dim targetPoint As Point = CType(sender, TreeView).PointToClient(New Point(e.X, e.Y))   'x,y coor --> punt
+        Dim targetPoint As Point = treeView.PointToClient(New Point(e.X, e.Y))   'x,y coor --> punt
         Dim targetNode As TreeNode = treeView.GetNodeAt(targetPoint) 'Het punt --> Knoop
         ' DragOver fires repeatedly, so the selection only changes when the hovered node changes.
         ' The check below still runs: a drag that starts on the selected node is over it at once.
@@ -225,9 +225,9 @@ Public Class Form1
                 RichTextBox1.Focus()
             Case "info www.softwarehouse.example"
                 System.Diagnostics.Process.Start("IExplore.exe", "www.softwarehouse.example")
-            Case "knippen" : DirectCast(RichTextBox1, TextBoxBase).Cut()
-            Case "kopie" : DirectCast(RichTextBox1, TextBoxBase).Copy()
-            Case "plakken" : DirectCast(RichTextBox1, TextBoxBase).Paste()
+            Case "knippen" : RichTextBox1.Cut()
+            Case "kopie" : RichTextBox1.Copy()
+            Case "plakken" : RichTextBox1.Paste()
         End Select
         ' Style buttons are re-synced by SelectionChanged, which sets Pushed from the selection's
         ' font.
