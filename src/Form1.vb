@@ -124,11 +124,9 @@ Public Class Form1
     ' RichTextBox <------------------------------------------------------------------
     Private Sub RichTextBox1_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles RichTextBox1.LostFocus
         Try
-            Dim select_node As TreeNode = TreeView1.SelectedNode
-            Dim File As String = select_node.Tag & ".rtf"
             ' Focus leaves the box when the tree is clicked, so the text is saved under the old
             ' node before selection changes.
-            RichTextBox1.SaveFile(FilePath & DataMap & File)
+            RichTextBox1.SaveFile(FilePath & DataMap & TreeView1.SelectedNode.Tag & ".rtf")
         Catch e_error As Exception
             MessageBox.Show(e_error.Message)
         End Try
@@ -140,9 +138,7 @@ Public Class Form1
         RichTextBox1.Enabled = True
         If CStr(TreeView1.SelectedNode.Tag) <> "" AndAlso IO.File.Exists(FilePath & DataMap & TreeView1.SelectedNode.Tag & ".rtf") Then
             Try
-                Dim select_node As TreeNode = TreeView1.SelectedNode
-                Dim File As String = select_node.Tag & ".rtf"
-                RichTextBox1.LoadFile(FilePath & DataMap & File)
+                RichTextBox1.LoadFile(FilePath & DataMap & TreeView1.SelectedNode.Tag & ".rtf")
             Catch e_error As Exception
                 RichTextBox1.Enabled = False
                 MessageBox.Show(e_error.Message)
